@@ -24,6 +24,8 @@ Public Class cleanXls
                 ' here.
                 fAbout.ShowDialog()
                 fAbout.Dispose()
+            Case Keys.F5
+                cmdExec.PerformClick()
         End Select
     End Sub
 
