@@ -32,12 +32,15 @@ Namespace Microsoft.Office.Interop.Excel
         End Sub
 
         Public Function Open(ByVal Filename As String) As Workbook
-            Dim objDoc As SpreadsheetDocument
-            Try
-                objDoc = SpreadsheetDocument.Open(Filename, True, New OpenSettings With {.AutoSave = False})
-            Catch ex As Exception When TypeOf ex Is OpenXmlPackageException OrElse TypeOf ex Is IO.FileFormatException OrElse TypeOf ex Is IO.InvalidDataException
-                Throw New NotSupportedException(Filename & " は Open XML 形式 (.xlsx, .xlsm) のブックではありません。.xls 形式のブックはこの Excel の代替では開けません。", ex)
-            End Try
+            ' An Open XML workbook is a zip file, which starts with "PK"; a .xls workbook does not.
+            Dim bytHead(1) As Byte
+            Using objFile As IO.FileStream = IO.File.OpenRead(Filename)
+                objFile.Read(bytHead, 0, 2)
+            End Using
+            If System.Text.Encoding.ASCII.GetString(bytHead) <> "PK" Then
+                Throw New NotSupportedException(Filename & " は Open XML 形式 (.xlsx, .xlsm) のブックではありません。.xls 形式のブックはこの Excel の代替では開けません。")
+            End If
+            Dim objDoc As SpreadsheetDocument = SpreadsheetDocument.Open(Filename, True, New OpenSettings With {.AutoSave = False})
             Dim objBook As New Workbook(objApp, objDoc)
             lstBooks.Add(objBook)
             Return objBook
