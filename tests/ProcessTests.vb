@@ -1,7 +1,7 @@
 Public Class ProcessTests
     Inherits FormTest
 
-    ' Every option ticked; the two warnings are answered with strAnswer.
+    ' Every option ticked; the two warnings are answered with resAnswer.
     Private Function StartWithEveryOption(ByVal resAnswer As DialogResult) As cleanXls.cleanXls
         Dim frmMain As cleanXls.cleanXls = StartForm()
         frmMain.txtFolder.Text = strBooks
@@ -70,7 +70,9 @@ Public Class ProcessTests
         Dim strDropped As String = MakeBook("dropped.xlsx")
         Dim strOther As String = Snapshot(MakeBook("other.xlsx"))
         Dim frmMain As cleanXls.cleanXls = StartWithEveryOption(DialogResult.Yes)
-        Dim objData As New DataObject(DataFormats.FileDrop, New String() {strBooks, strDropped})
+        Dim strNote As String = Path.Combine(strBooks, "note.txt")
+        File.WriteAllText(strNote, "not a workbook")
+        Dim objData As New DataObject(DataFormats.FileDrop, New String() {strBooks, strNote, strDropped})
         Dim e As New DragEventArgs(objData, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None)
         Raise(frmMain, "OnDragEnter", e)
         Assert.Equal(DragDropEffects.Copy, e.Effect)
