@@ -334,171 +334,177 @@ Public Class cleanXls
         sbrStatus.Text = "処理中 (" & Replace(Path.GetFileName(strFileNameI), "&", "&&", 1, -1, CompareMethod.Text) & ")"
 
         Excel = New Microsoft.Office.Interop.Excel.Application
-        ' Suppresses Excel prompts during the deletes and Save. Without this, a dialog could block
-        ' the hidden instance.
-        Excel.DisplayAlerts = False
+        ' Whatever happens to the workbook, Finally quits and releases Excel and enables the form
+        ' again. After an error, alerts are still off, so Quit drops the unsaved changes without a
+        ' prompt, and the error goes on to the caller.
+        Try
+            ' Suppresses Excel prompts during the deletes and Save. Without this, a dialog could block
+            ' the hidden instance.
+            Excel.DisplayAlerts = False
 
-        BookList = Excel.Workbooks
-        BookData = BookList.Open(strFileNameI)
+            BookList = Excel.Workbooks
+            BookData = BookList.Open(strFileNameI)
 
-        '''
-        ''' Stylesの削除
-        '''
-        If chkDeleteStyles.Checked Then
-            Dim objStyles As Microsoft.Office.Interop.Excel.Styles = BookData.Styles
-            Dim objStyle As Microsoft.Office.Interop.Excel.Style
+            '''
+            ''' Stylesの削除
+            '''
+            If chkDeleteStyles.Checked Then
+                Dim objStyles As Microsoft.Office.Interop.Excel.Styles = BookData.Styles
+                Dim objStyle As Microsoft.Office.Interop.Excel.Style
 
-            Dim intStyleCnt As Integer = objStyles.Count
+                Dim intStyleCnt As Integer = objStyles.Count
 
-            sbrSheetCount.Text = "0/" & intStyleCnt
-            ' Walk from the end, because deleting a style shifts the indexes of the ones after it.
-            ' The progress label counts up: with 10 styles, i = 10 shows "1/10".
-            For i As Integer = intStyleCnt To 1 Step -1
-                ' A style that fails to read or delete is skipped and the loop goes on.
-                Try
-                    objStyle = objStyles(i)
-                    If objStyle.BuiltIn = False Then
-                        objStyle.Delete()
-                    End If
-                    Marshal.ReleaseComObject(objStyle)
-                    ' This counts every style visited, including built-in ones that are kept.
-                    sbrSheetCount.Text = (intStyleCnt - i + 1) & "/" & intStyleCnt
+                sbrSheetCount.Text = "0/" & intStyleCnt
+                ' Walk from the end, because deleting a style shifts the indexes of the ones after it.
+                ' The progress label counts up: with 10 styles, i = 10 shows "1/10".
+                For i As Integer = intStyleCnt To 1 Step -1
+                    ' A style that fails to read or delete is skipped and the loop goes on.
+                    Try
+                        objStyle = objStyles(i)
+                        If objStyle.BuiltIn = False Then
+                            objStyle.Delete()
+                        End If
+                        Marshal.ReleaseComObject(objStyle)
+                        ' This counts every style visited, including built-in ones that are kept.
+                        sbrSheetCount.Text = (intStyleCnt - i + 1) & "/" & intStyleCnt
 
-                Catch ex As Exception
+                    Catch ex As Exception
 
-                End Try
-            Next
-            Marshal.ReleaseComObject(objStyles)
-        End If
-        '''
-        ''' Stylesの削除
-        '''
-
-        '''
-        ''' 名前定義の削除
-        '''
-        If chkDeleteNames.Checked Then
-            Dim objNames As Microsoft.Office.Interop.Excel.Names = BookData.Names
-            Dim objName As Microsoft.Office.Interop.Excel.Name
-            Dim cntName As Integer = objNames.Count
-            Dim cnt As Integer = 0
-
-            sbrSheetCount.Text = "0/" & cntName
-            For Each objName In objNames
-                Try
-                    objName.Delete()
-                    ' cnt counts only names whose Delete did not throw, so the label can end below
-                    ' cntName.
-                    cnt = cnt + 1
-                    Marshal.ReleaseComObject(objName)
-                    sbrSheetCount.Text = (cnt) & "/" & cntName
-                Catch ex As Exception
-                End Try
-            Next
-            Marshal.ReleaseComObject(objNames)
-        End If
-        '''
-        ''' 名前定義の削除
-        '''
-
-        '''
-        ''' シートの処理
-        '''
-        If chkFont.Checked Or chkCursolA1.Checked Or chkZoom100.Checked Or chkSheet1Top.Checked Then
-            objSheets = BookData.Worksheets
-            Dim objSheet As Microsoft.Office.Interop.Excel.Worksheet
-
-            Dim intSheetCnt As Integer = objSheets.Count
-
-            sbrSheetCount.Text = "0/" & intSheetCnt
-            For i As Integer = 1 To intSheetCnt
-                objSheet = CType(objSheets(i), Microsoft.Office.Interop.Excel.Worksheet)
-                ' Select on A1 and ActiveWindow.Zoom both act on the active sheet, so each sheet
-                ' is activated first. The cast to _Worksheet picks the Activate method over the
-                ' Activate event of the same name.
-                CType(objSheet, Microsoft.Office.Interop.Excel._Worksheet).Activate()
-
-                sbrSheetCount.Text = (i) & "/" & intSheetCnt
-
-                If chkFont.Checked Then
-                    If cbxFontName.Text <> String.Empty Then
-                        ' Cells covers the whole sheet, so every cell gets the font, including
-                        ' empty ones.
-                        Dim objCells As Microsoft.Office.Interop.Excel.Range = objSheet.Cells
-                        Dim objFont As Microsoft.Office.Interop.Excel.Font = objCells.Font
-
-                        objFont.Name = cbxFontName.Text
-
-                        Marshal.ReleaseComObject(objFont)
-                        objFont = Nothing
-                        Marshal.ReleaseComObject(objCells)
-                        objCells = Nothing
-                    End If
-
-                    If cbxFontSize.Text <> String.Empty Then
-                        Dim objCellsS As Microsoft.Office.Interop.Excel.Range = objSheet.Cells
-                        Dim objFontS As Microsoft.Office.Interop.Excel.Font = objCellsS.Font
-
-                        ' The text from the list (1 to 409) is passed as is for Excel to convert.
-                        objFontS.Size = cbxFontSize.Text
-
-                        Marshal.ReleaseComObject(objFontS)
-                        objFontS = Nothing
-                        Marshal.ReleaseComObject(objCellsS)
-                        objCellsS = Nothing
-                    End If
-                End If
-
-                If chkCursolA1.Checked Then
-                    Dim objRangeA1 As Microsoft.Office.Interop.Excel.Range = objSheet.Range("A1")
-                    objRangeA1.Select()
-                    Marshal.ReleaseComObject(objRangeA1)
-                    objRangeA1 = Nothing
-                End If
-
-                If chkZoom100.Checked Then
-                    ' The zoom setting applies to the sheet activated above in this window, so
-                    ' each sheet gets its own zoom.
-                    Dim objWindow As Microsoft.Office.Interop.Excel.Window = Excel.ActiveWindow
-                    objWindow.Zoom = 100
-                    Marshal.ReleaseComObject(objWindow)
-                    objWindow = Nothing
-                End If
-
-                Marshal.ReleaseComObject(objSheet)
-                objSheet = Nothing
-            Next
-
-            ' The loop leaves the last sheet active. This runs after the loop so that the first
-            ' sheet ends up in front.
-            If chkSheet1Top.Checked Then
-                Dim objSheetTop As Microsoft.Office.Interop.Excel.Worksheet = CType(objSheets(1), Microsoft.Office.Interop.Excel.Worksheet)
-                CType(objSheetTop, Microsoft.Office.Interop.Excel._Worksheet).Activate()
-                Marshal.ReleaseComObject(objSheetTop)
-                objSheetTop = Nothing
+                    End Try
+                Next
+                Marshal.ReleaseComObject(objStyles)
             End If
+            '''
+            ''' Stylesの削除
+            '''
 
-            Marshal.ReleaseComObject(objSheets)
-        End If
-        '''
-        ''' シートの処理
-        '''
+            '''
+            ''' 名前定義の削除
+            '''
+            If chkDeleteNames.Checked Then
+                Dim objNames As Microsoft.Office.Interop.Excel.Names = BookData.Names
+                Dim objName As Microsoft.Office.Interop.Excel.Name
+                Dim cntName As Integer = objNames.Count
+                Dim cnt As Integer = 0
 
-        BookData.Save()
-        ' Alerts are turned back on before Quit, after Save has already run without prompts.
-        Excel.DisplayAlerts = True
-        Excel.Quit()
+                sbrSheetCount.Text = "0/" & cntName
+                For Each objName In objNames
+                    Try
+                        objName.Delete()
+                        ' cnt counts only names whose Delete did not throw, so the label can end below
+                        ' cntName.
+                        cnt = cnt + 1
+                        Marshal.ReleaseComObject(objName)
+                        sbrSheetCount.Text = (cnt) & "/" & cntName
+                    Catch ex As Exception
+                    End Try
+                Next
+                Marshal.ReleaseComObject(objNames)
+            End If
+            '''
+            ''' 名前定義の削除
+            '''
 
-        ' The COM references are released after Quit so that the Excel process can end.
-        Marshal.ReleaseComObject(BookData)
-        Marshal.ReleaseComObject(BookList)
-        Marshal.ReleaseComObject(Excel)
-        objSheets = Nothing
-        BookData = Nothing
-        BookList = Nothing
-        Excel = Nothing
+            '''
+            ''' シートの処理
+            '''
+            If chkFont.Checked Or chkCursolA1.Checked Or chkZoom100.Checked Or chkSheet1Top.Checked Then
+                objSheets = BookData.Worksheets
+                Dim objSheet As Microsoft.Office.Interop.Excel.Worksheet
 
-        Call FORM_CONTROL(True)
+                Dim intSheetCnt As Integer = objSheets.Count
+
+                sbrSheetCount.Text = "0/" & intSheetCnt
+                For i As Integer = 1 To intSheetCnt
+                    objSheet = CType(objSheets(i), Microsoft.Office.Interop.Excel.Worksheet)
+                    ' Select on A1 and ActiveWindow.Zoom both act on the active sheet, so each sheet
+                    ' is activated first. The cast to _Worksheet picks the Activate method over the
+                    ' Activate event of the same name.
+                    CType(objSheet, Microsoft.Office.Interop.Excel._Worksheet).Activate()
+
+                    sbrSheetCount.Text = (i) & "/" & intSheetCnt
+
+                    If chkFont.Checked Then
+                        If cbxFontName.Text <> String.Empty Then
+                            ' Cells covers the whole sheet, so every cell gets the font, including
+                            ' empty ones.
+                            Dim objCells As Microsoft.Office.Interop.Excel.Range = objSheet.Cells
+                            Dim objFont As Microsoft.Office.Interop.Excel.Font = objCells.Font
+
+                            objFont.Name = cbxFontName.Text
+
+                            Marshal.ReleaseComObject(objFont)
+                            objFont = Nothing
+                            Marshal.ReleaseComObject(objCells)
+                            objCells = Nothing
+                        End If
+
+                        If cbxFontSize.Text <> String.Empty Then
+                            Dim objCellsS As Microsoft.Office.Interop.Excel.Range = objSheet.Cells
+                            Dim objFontS As Microsoft.Office.Interop.Excel.Font = objCellsS.Font
+
+                            ' The text from the list (1 to 409) is passed as is for Excel to convert.
+                            objFontS.Size = cbxFontSize.Text
+
+                            Marshal.ReleaseComObject(objFontS)
+                            objFontS = Nothing
+                            Marshal.ReleaseComObject(objCellsS)
+                            objCellsS = Nothing
+                        End If
+                    End If
+
+                    If chkCursolA1.Checked Then
+                        Dim objRangeA1 As Microsoft.Office.Interop.Excel.Range = objSheet.Range("A1")
+                        objRangeA1.Select()
+                        Marshal.ReleaseComObject(objRangeA1)
+                        objRangeA1 = Nothing
+                    End If
+
+                    If chkZoom100.Checked Then
+                        ' The zoom setting applies to the sheet activated above in this window, so
+                        ' each sheet gets its own zoom.
+                        Dim objWindow As Microsoft.Office.Interop.Excel.Window = Excel.ActiveWindow
+                        objWindow.Zoom = 100
+                        Marshal.ReleaseComObject(objWindow)
+                        objWindow = Nothing
+                    End If
+
+                    Marshal.ReleaseComObject(objSheet)
+                    objSheet = Nothing
+                Next
+
+                ' The loop leaves the last sheet active. This runs after the loop so that the first
+                ' sheet ends up in front.
+                If chkSheet1Top.Checked Then
+                    Dim objSheetTop As Microsoft.Office.Interop.Excel.Worksheet = CType(objSheets(1), Microsoft.Office.Interop.Excel.Worksheet)
+                    CType(objSheetTop, Microsoft.Office.Interop.Excel._Worksheet).Activate()
+                    Marshal.ReleaseComObject(objSheetTop)
+                    objSheetTop = Nothing
+                End If
+
+                Marshal.ReleaseComObject(objSheets)
+            End If
+            '''
+            ''' シートの処理
+            '''
+
+            BookData.Save()
+            ' Alerts are turned back on before Quit, after Save has already run without prompts.
+            Excel.DisplayAlerts = True
+        Finally
+            Excel.Quit()
+
+            ' The COM references are released after Quit so that the Excel process can end.
+            If BookData IsNot Nothing Then Marshal.ReleaseComObject(BookData)
+            If BookList IsNot Nothing Then Marshal.ReleaseComObject(BookList)
+            Marshal.ReleaseComObject(Excel)
+            objSheets = Nothing
+            BookData = Nothing
+            BookList = Nothing
+            Excel = Nothing
+
+            Call FORM_CONTROL(True)
+        End Try
         sbrStatus.Text = "処理終了 (" & Replace(Path.GetFileName(strFileNameI), "&", "&&", 1, -1, CompareMethod.Text) & ")"
     End Sub
 

@@ -62,6 +62,12 @@ Public Class ProcessTests
         Assert.True(frmMain.cmdExec.Enabled)
         AssertProcessed(strFirst, frmMain.cbxFontName.Text)
         AssertProcessed(strSecond, frmMain.cbxFontName.Text)
+
+        ' A workbook that can't be opened: the error comes out, and the form is enabled again.
+        File.WriteAllText(Path.Combine(strBooks, "broken.xlsx"), "not a workbook")
+        Assert.ThrowsAny(Of Exception)(Sub() frmMain.cmdExec.PerformClick())
+        Assert.True(frmMain.cmdExec.Enabled)
+        Assert.Equal(Cursors.Default, frmMain.Cursor)
         frmMain.Close()
     End Sub
 
