@@ -279,14 +279,14 @@ Public Class cleanXls
 
         '確認メッセージ
         If chkDeleteStyles.Checked = True Then
-            If MsgBox(My.Resources.WARN_DELETE_STYLES, MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, "Clean XLS") = MsgBoxResult.No Then
+            If MsgBox(My.Resources.WARN_DELETE_STYLES, MsgBoxStyle.YesNo Or MsgBoxStyle.Exclamation, "Clean XLS") = MsgBoxResult.No Then
                 sbrStatus.Text = "処理が中止されました。"
                 Exit Sub
             End If
         End If
 
         If chkDeleteNames.Checked = True Then
-            If MsgBox(My.Resources.WARN_DELETE_NAMES, MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, "Clean XLS") = MsgBoxResult.No Then
+            If MsgBox(My.Resources.WARN_DELETE_NAMES, MsgBoxStyle.YesNo Or MsgBoxStyle.Exclamation, "Clean XLS") = MsgBoxResult.No Then
                 sbrStatus.Text = "処理が中止されました。"
                 Exit Sub
             End If
