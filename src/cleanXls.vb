@@ -14,8 +14,6 @@ Public Class cleanXls
     Private strFileList() As String
 
     Private Sub cleanXls_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
-        Dim strAssVer() As String = Split(Application.ProductVersion, ".")
-
         Select Case e.KeyCode
             Case Keys.F1
                 Dim fAbout As frmAbout = New frmAbout()
