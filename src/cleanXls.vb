@@ -31,8 +31,8 @@ Public Class cleanXls
         'アイコンを取得する
         Me.Icon = My.Resources.iconCleanXls
 
-        Dim resultA As Boolean
-        Dim resultB As Boolean
+        Dim blnFontNameFound As Boolean
+        Dim blnFontSizeFound As Boolean
         Dim FormTop As Integer = 0
         Dim FormLeft As Integer = 0
         ' Only the primary screen's working area is used, so a saved position on another monitor
@@ -93,8 +93,8 @@ Public Class cleanXls
                 String.Empty, _
                 Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini")
 
-        resultA = False
-        resultB = False
+        blnFontNameFound = False
+        blnFontSizeFound = False
 
         ' Flags are stored as "1" or "0". A missing key or any other value leaves the box
         ' unchecked.
@@ -129,12 +129,12 @@ Public Class cleanXls
             If fam(i).IsStyleAvailable(FontStyle.Regular) Then
                 cbxFontName.Items.Add(fam(i).Name)
                 If fam(i).Name = strFontName Then
-                    resultA = True
+                    blnFontNameFound = True
                 End If
             End If
         Next
 
-        If resultA Then
+        If blnFontNameFound Then
             cbxFontName.Text = strFontName
         End If
 
@@ -144,11 +144,11 @@ Public Class cleanXls
         For j = 1 To 409
             cbxFontSize.Items.Add(CStr(j))
             If CStr(j) = strFontSize Then
-                resultB = True
+                blnFontSizeFound = True
             End If
         Next
 
-        If resultB Then
+        If blnFontSizeFound Then
             cbxFontSize.Text = strFontSize
         End If
 
