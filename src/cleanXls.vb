@@ -291,7 +291,7 @@ Public Class cleanXls
         End If
 
         Dim intDoCnt As Integer
-        Dim strFileName As String = String.Empty
+        Dim strExtension As String = String.Empty
         intDoCnt = 0
 
         ' UBound + 1 is the entry count. An empty folder shows "0/0" and the loop does not run.
@@ -304,10 +304,10 @@ Public Class cleanXls
 
             ' Entries that are not existing files, such as dropped folders, are skipped.
             If File.Exists(strFileList(i)) Then
-                strFileName = Path.GetExtension(strFileList(i))
+                strExtension = Path.GetExtension(strFileList(i))
                 ' Mid drops the leading dot and takes three characters. For example, ".xlsx" gives
                 ' "xls", which becomes "XLS". A name with no extension gives "" and is skipped.
-                If StrConv(Mid(strFileName, 2, 3), VbStrConv.Uppercase) = "XLS" Then
+                If StrConv(Mid(strExtension, 2, 3), VbStrConv.Uppercase) = "XLS" Then
                     intDoCnt = intDoCnt + 1
                     fileProcess(strFileList(i), intDoCnt)
                 End If
