@@ -1,4 +1,4 @@
-Public Class JobTests
+Public Class MainFormTests
     Inherits FormTest
 
     <Fact>
